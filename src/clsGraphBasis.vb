@@ -155,3 +155,55 @@ Public Structure structGraphVisualSettings
     Dim graph_linestyle_yerrorbar As structGraphVisualSettingsLine
     Dim series_defaultvisualsettings As structGraphDataSeriesVisualSettings
 End Structure
+''' <summary>
+''' A closed range of whole numbers, for example a span of screen pixels or a count of ticks. Both
+''' ends are included; min is expected not to exceed max.
+''' </summary>
+Public Structure structMinMaxInteger
+    Dim min As Integer
+    Dim max As Integer
+End Structure
+''' <summary>
+''' The colour set of one data series. Lines, markers and the legend use colour_main; the bar
+''' colours serve column graphs; colour_datalabel writes the series' user labels.
+''' </summary>
+Public Structure structGraphDataSeriesColour
+    Dim colour_main As Drawing.Color
+    Dim colour_bar_edgetrim As Drawing.Color
+    Dim colour_bar_fringe As Drawing.Color
+    Dim colour_datalabel As Drawing.Color
+    ''' <summary>
+    ''' Fills the whole set from one colour. The fringe is the colour moved blend (0..1) of the way
+    ''' toward the plot background and the edge trim twice as far, so on a light background both
+    ''' are lighter shades of it; the data label is the colour halfway to black. alpha (0..255)
+    ''' replaces the alpha of all but the data label, which stays opaque.
+    ''' </summary>
+    Sub BuildBarSet(ByVal colour As Drawing.Color, ByVal background As Drawing.Color, ByVal alpha As Byte, ByVal blend As Double)
+        Dim c As New classColour(background, colour)
+        colour_main = Drawing.Color.FromArgb(alpha, colour)
+        colour_bar_fringe = Drawing.Color.FromArgb(alpha, c.toolBlend(colour, background, blend))
+        colour_bar_edgetrim = Drawing.Color.FromArgb(alpha, c.toolBlend(colour, background, blend * 2))
+        colour_datalabel = c.toolBlend(colour, Drawing.Color.Black, 0.5)
+    End Sub
+End Structure
+''' <summary>
+''' How one data series is drawn. Assignment copies the nested line and colour settings by value.
+''' </summary>
+Public Structure structGraphDataSeriesVisualSettings
+    ''' <summary>
+    ''' The type is recorded with the series; every type is drawn as series_linevisualsettings say.
+    ''' </summary>
+    Dim series_graphtype As enumGraphType
+    Dim series_linevisualsettings As structGraphVisualSettingsLine
+    Dim series_color As structGraphDataSeriesColour
+    Dim series_yerrorbars As Boolean            ' Y error bars shown
+    Dim series_yerrorbar_pc As Double           ' Y error bar size, percent of the value
+    ''' <summary>
+    ''' Turns the Y error bars off and keeps pc (percent of the value) as their size, should they
+    ''' be turned on again.
+    ''' </summary>
+    Sub ErrorBarsOff(ByVal pc As Double)
+        series_yerrorbars = False
+        series_yerrorbar_pc = pc
+    End Sub
+End Structure

@@ -155,6 +155,11 @@ Partial Public Class controlCalibratorInterface
     Private Const DEFAULT_TEMPLATE_ACTIVITY As String = "999.99"
     Private Const DEFAULT_TEMPLATE_UNITS As String = "MBq"
 
+    ''' <summary>
+    ''' Every region keeps this many pixels clear on each side when its font is sized.
+    ''' </summary>
+    Private Const DEFAULT_INTERNALMARGIN As Integer = 4
+
 #End Region
 
 #Region " Property Attributes - Constants "
@@ -848,6 +853,54 @@ Partial Public Class controlCalibratorInterface
             region.textsize = region.rect.Size
             region.points = 1
         End If
+
+    End Sub
+    ''' <summary>
+    ''' RatioInformation is the share of the height above the information. Squarish puts the
+    ''' isotope (RatioIsotope of that height) over the activity and units; Longish puts it to their
+    ''' left (RatioIsotope of the width). RatioUnits is the units' width against the activity's.
+    ''' </summary>
+    Private Sub gdrawCalculateDimentions(ByVal g As Graphics, ByVal width As Integer, ByVal height As Integer)
+
+        Dim top_height As Integer = CInt(height * state_ratio_information)
+        Dim isotope As Rectangle
+        Dim reading As Rectangle
+        Dim lines() As String
+        If state_displaystyle = enumCalibratorInterfaceDisplayStyle.Squarish Then
+            isotope = New Rectangle(0, 0, width, CInt(top_height * state_ratio_isotope))
+            reading = New Rectangle(0, isotope.Bottom, width, top_height - isotope.Height)
+            lines = New String() {state_content.calibrator & " (" & state_content.connection & ")", state_content.notes}
+        Else
+            isotope = New Rectangle(0, 0, CInt(width * state_ratio_isotope), top_height)
+            reading = New Rectangle(isotope.Right, 0, width - isotope.Width, top_height)
+            lines = New String() {state_content.calibrator, state_content.connection, state_content.notes}
+        End If
+        Dim units_width As Integer = CInt(reading.Width * state_ratio_units / (1 + state_ratio_units))
+
+        With state_dimentions
+            .size_width = width
+            .size_height = height
+            .region_isotope.rect = isotope
+            .region_activity.rect = New Rectangle(reading.Left, reading.Top, reading.Width - units_width, reading.Height)
+            .region_units.rect = New Rectangle(.region_activity.rect.Right, reading.Top, units_width, reading.Height)
+            .region_information.rect = New Rectangle(0, top_height, width, height - top_height)
+            .region_isotope.internalmargin = DEFAULT_INTERNALMARGIN
+            .region_activity.internalmargin = DEFAULT_INTERNALMARGIN
+            .region_units.internalmargin = DEFAULT_INTERNALMARGIN
+            .region_information.internalmargin = DEFAULT_INTERNALMARGIN
+        End With
+
+        ' The templates, not the live values, size the activity, units and isotope, so their
+        ' fonts stay steady. The information font fits its longest line, one line per share of
+        ' the height.
+        Dim longest As String = ""
+        For Each line As String In lines
+            If Len(line) > Len(longest) Then longest = line
+        Next
+        Call Me.gdrawScaleFont(g, state_template_activity, state_dimentions.region_activity, 1)
+        Call Me.gdrawScaleFont(g, state_template_units, state_dimentions.region_units, 1)
+        Call Me.gdrawScaleFont(g, DEFAULT_VALUE_ISOTOPE, state_dimentions.region_isotope, 1)
+        Call Me.gdrawScaleFont(g, longest, state_dimentions.region_information, lines.Length)
 
     End Sub
     Private Sub gdrawTime(ByVal g As Graphics, ByVal lasttextrect As Rectangle, ByVal sp As Point, ByVal align As StringAlignment)

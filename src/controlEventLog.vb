@@ -286,7 +286,9 @@ Public Class controlEventLog
 
         ' Update Event List
         lvClearList()
-        For Each tempitem In state_events
+        ' state_events is newest first and each append goes in at the top, so the oldest goes first.
+        For i As Integer = state_events.Count - 1 To 0 Step -1
+            tempitem = CType(state_events(i), classEvent)
             lvAppendEvent(tempitem)
         Next
 

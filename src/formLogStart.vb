@@ -73,7 +73,7 @@ Public Class formLogStart
 
     'validate the stuff from the form
     Private Function FormValidate() As Boolean
-        state_settings_edited.state_folder = FileBoxFolderTestDefault(Field_Folder.Text, state_settings_edited.state_folder, True)
+        state_settings_edited.state_folder = FileBoxFolderTestDefault(Field_Folder.Text, state_settings_original.state_folder, True)
         Field_Folder.Text = state_settings_edited.state_folder
 
         state_settings_edited.state_filename = Field_Filename.Text
@@ -99,6 +99,7 @@ Public Class formLogStart
         FormGrab()
         If FormValidate() Then
             state_dialogresult = Windows.Forms.DialogResult.OK
+            Me.DialogResult = Windows.Forms.DialogResult.OK
             Me.Hide()
         End If
     End Sub

@@ -10,7 +10,7 @@ Public Class formSettings
 
         ' defaults
         state_result = init
-        state_dialogresult = Windows.Forms.DialogResult.OK
+        state_dialogresult = Windows.Forms.DialogResult.Cancel
 
         ' Runs after InitializeComponent because the fields must exist before they are filled.
         formPopulate()
@@ -66,6 +66,7 @@ Public Class formSettings
 
         ' update
         formGrab()
+        state_dialogresult = Windows.Forms.DialogResult.OK
         Me.DialogResult = Windows.Forms.DialogResult.OK
 
         ' close
