@@ -70,10 +70,13 @@ Module Ui
     End Sub
 
     ''' <summary>
-    ''' Reads a private field of the program's objects, such as formMain.state_datalogger.
+    ''' Reads a field of the program's objects that the tests can't name, such as formMain's
+    ''' state_crc25 (WithEvents, so stored as _state_crc25).
     ''' </summary>
     Function PrivateField(ByVal target As Object, ByVal name As String) As Object
-        Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target)
+        Dim flags As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim field As FieldInfo = If(target.GetType().GetField(name, flags), target.GetType().GetField("_" & name, flags))
+        Return field.GetValue(target)
     End Function
 
     ''' <summary>
