@@ -99,6 +99,8 @@ Public Class formLogStart
         FormGrab()
         If FormValidate() Then
             state_dialogresult = Windows.Forms.DialogResult.OK
+            ' DialogResult ends ShowDialog and enables the main form again; under Mono, Hide alone
+            ' leaves the main form disabled.
             Me.DialogResult = Windows.Forms.DialogResult.OK
             Me.Hide()
         End If

@@ -77,7 +77,7 @@ Public Class CalibratorTests
     End Sub
 
     <Fact>
-    Sub Display_ShowsOverrange_AndDisconnectedAfterDisconnect()
+    Sub Display_ShowsOverrange_DisconnectStopsLoggingAndPolling()
         UseReadings("Tc99m 1.0 0")
         Dim f As formMain = Connected("LastCalibratorType, 2")
         Try
@@ -85,7 +85,15 @@ Public Class CalibratorTests
             Assert.True(WaitFor(Function() d.ValueActivity = "Overrange"))
             Assert.Equal("", d.ValueUnits)
             Assert.Equal("Logging Stopped", d.ValueNotes)
+            OnDialog(Of formLogStart)(Sub(l)
+                                          l.Field_Folder.Text = Path.GetTempPath()
+                                          l.Button_Accept.PerformClick()
+                                      End Sub)
+            f.tsRecord.PerformClick()
+            Assert.StartsWith("Logging every 1 sec(s)", d.ValueNotes)
             f.tsDisconnect.PerformClick()
+            Assert.False(PrivateField(f, "state_log_active"))
+            Assert.False(f.miFileStop.Enabled)
             Assert.Equal("Disconnected", d.ValueConnection)
             Assert.Equal("0.0", d.ValueActivity)
             Assert.False(CType(PrivateField(f, "state_crc55"), classCalibrator55Series).state_active)

@@ -93,6 +93,7 @@ Public Class MainTests
                                           d.ButtonOK.PerformClick()
                                       End Sub)
             f.tsOptions.PerformClick()
+            Assert.True(f.Enabled)
             Assert.Equal(1, f.state_settings.state_datalog.state_loginterval)
             Assert.True(f.state_settings.state_splash)
             Assert.Contains("DataLogInterval, 1", File.ReadAllLines(SettingsFile()))
