@@ -271,7 +271,7 @@ Partial Class formSettings
         Me.Field_Message.Name = "Field_Message"
         Me.Field_Message.Size = New System.Drawing.Size(559, 47)
         Me.Field_Message.TabIndex = 66
-        Me.Field_Message.Text = "Use the following tokens when specifying the datalog filename template:" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "{date} {time} {type} {por" & _
+        Me.Field_Message.Text = "Use the following tokens when specifying the datalog filename template:" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "{date} {time} {caltype} {por" & _
             "t}"
         '
         'SplitContainer1
