@@ -68,15 +68,16 @@ Public Class classCalibrator15Series
 
 #Region "classCalibrator15Series - class character functions"
     ''' <summary>
-    ''' Expects "COMn": "COM12" becomes 12. Shorter or non-numeric strings throw before
-    ''' TryPortChange and are swallowed, so the port stays as it was.
+    ''' Expects "COMn": "COM12" becomes 12, and True is returned. Shorter or non-numeric strings
+    ''' throw before TryPortChange and give False, so the port stays as it was.
     ''' </summary>
     Public Function TryChangePort(ByVal portstr As String) As Boolean
         Try
             portstr = portstr.Substring(3, portstr.Length - 3)
             Me.state_port.TryPortChange(Integer.Parse(portstr))
+            Return True
         Catch ex As Exception
-
+            Return False
         End Try
     End Function
 #End Region

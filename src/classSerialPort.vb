@@ -172,7 +172,7 @@ Public Class classSerialPort
 
     s = ""
     actualcount = StatePort.Read(buffer, 0, buffercount)
-    For i = 0 To buffercount - 1
+    For i = 0 To actualcount - 1
       ' This code interprets the character for visible display
       ' in the string, so that non-printable
       ' characters become a printable sign.

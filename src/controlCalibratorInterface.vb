@@ -303,7 +303,7 @@ Partial Public Class controlCalibratorInterface
 
     <System.ComponentModel.Description(DESCRIPTION_COLOUR_BG)> _
     <System.ComponentModel.Category(PROPGROUP_GENERAL)> _
-    <System.ComponentModel.DefaultValue(GetType(Color), DEFAULT_COLOUR_BG)> _
+    <System.ComponentModel.DefaultValue(GetType(enumCalibratorInterfaceColourScheme), "Default")> _
     Property ColourScheme() As enumCalibratorInterfaceColourScheme
         Get
             Return state_lastscheme
@@ -810,6 +810,7 @@ Partial Public Class controlCalibratorInterface
     ' declarations -------------------------------------------------------------
     Private Sub gdrawMakeDisplayFont(ByVal fontsize As Integer)
 
+        If state_font IsNot Nothing Then state_font.Dispose()
         state_font = Nothing
         If Me.state_fonttemplate IsNot Nothing Then
             ' The size is in pixels, not points, so "points" in the region structures is a pixel
@@ -950,7 +951,8 @@ Partial Public Class controlCalibratorInterface
     ' main drawing routine -----------------------------------------------------
     Private Sub gdrawCalibratorInterface(ByVal width As Integer, ByVal height As Integer)
 
-        ' new blank image
+        ' new blank image; the last one is released first
+        If state_bitmap IsNot Nothing Then state_bitmap.Dispose()
         state_bitmap = Nothing
 
         ' create the new image
@@ -1048,6 +1050,8 @@ Partial Public Class controlCalibratorInterface
 
         End Select
 
+        g.Dispose()
+
     End Sub
     Private Sub gdrawGraphSmartText(ByRef g As Graphics, ByRef tobj As structTextObject, ByVal text As String)
         ' Plain smart text goes onto a new line each time. The 20 is only a tab size and is unused
@@ -1093,7 +1097,7 @@ Partial Public Class controlCalibratorInterface
 
         ' debugging
         If Me.state_debug Then
-            g.DrawRectangle(New Pen(Color.Red, 1), tobj.state_rect)
+            g.DrawRectangle(Pens.Red, tobj.state_rect)
         End If
 
         ' overlap ???
@@ -1105,7 +1109,7 @@ Partial Public Class controlCalibratorInterface
 
                 ' debugging
                 If Me.state_debug Then
-                    g.DrawRectangle(New Pen(Color.Cyan, 1), tobj.state_rect)
+                    g.DrawRectangle(Pens.Cyan, tobj.state_rect)
                 End If
 
                 ' disable and set parameter
@@ -1121,7 +1125,9 @@ Partial Public Class controlCalibratorInterface
             If tobj.state_color_BG <> Color.Transparent Then
                 ' The background is filled with its RGB but with state_color_BG_alpha as its
                 ' alpha, so the colour's own alpha is replaced.
-                g.FillRectangle(New SolidBrush(Drawing.Color.FromArgb(CInt(tobj.state_color_BG_alpha), CInt(tobj.state_color_BG.R), CInt(tobj.state_color_BG.G), CInt(tobj.state_color_BG.B))), tobj.state_rect)
+                Using bg As New SolidBrush(Drawing.Color.FromArgb(CInt(tobj.state_color_BG_alpha), CInt(tobj.state_color_BG.R), CInt(tobj.state_color_BG.G), CInt(tobj.state_color_BG.B)))
+                    g.FillRectangle(bg, tobj.state_rect)
+                End Using
             End If
         End If
 
@@ -1130,7 +1136,9 @@ Partial Public Class controlCalibratorInterface
             If tobj.state_rotation = 0 Then
 
                 ' no rotation
-                g.DrawString(tobj.state_text, tobj.state_font, New SolidBrush(tobj.state_color_FG), tobj.state_sp, tobj.state_stringformat)
+                Using fg As New SolidBrush(tobj.state_color_FG)
+                    g.DrawString(tobj.state_text, tobj.state_font, fg, tobj.state_sp, tobj.state_stringformat)
+                End Using
 
             Else
 
@@ -1141,7 +1149,9 @@ Partial Public Class controlCalibratorInterface
                 ' draw on this bitmap, so both undo steps must stay. The angle is negated, so a
                 ' positive state_rotation turns the text anticlockwise on screen.
                 g.RotateTransform(-tobj.state_rotation, System.Drawing.Drawing2D.MatrixOrder.Prepend)
-                g.DrawString(tobj.state_text, tobj.state_font, New SolidBrush(tobj.state_color_FG), New Point(0, 0), tobj.state_stringformat)
+                Using fg As New SolidBrush(tobj.state_color_FG)
+                    g.DrawString(tobj.state_text, tobj.state_font, fg, New Point(0, 0), tobj.state_stringformat)
+                End Using
                 g.RotateTransform(tobj.state_rotation, System.Drawing.Drawing2D.MatrixOrder.Prepend)
                 g.TranslateTransform(-tobj.state_sp.X, -tobj.state_sp.Y)
 

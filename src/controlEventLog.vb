@@ -411,8 +411,9 @@ Public Class controlEventLog
             lvAutoSizeColumns()
 
         Catch ex As Exception
-            ' A failure while adding is reported through this same add path as an Exception event.
-            eventsAddException("classLogger", ex)
+            ' A failure while adding is reported through this same add path as an Exception event;
+            ' a failed Exception event is not reported again, so a failure that repeats ends here.
+            If ela.type <> enumEventLogType.Exception Then eventsAddException("classLogger", ex)
         End Try
 
     End Sub

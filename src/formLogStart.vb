@@ -136,7 +136,7 @@ Public Class formLogStart
     'browse for a sample log file and then get folder from that
     Private Sub Button_PickFilename_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_PickFilename.Click
         Dim st As String = ""
-        If FileTryPick(st, state_settings_original.state_filepath, "Data Log File (*.csv)|*.csv|All Files (*.*)|*.*") Then
+        If FileTryPick(st, state_settings_original.state_folder, "Data Log File (*.csv)|*.csv|All Files (*.*)|*.*") Then
             Field_Folder.Text = System.IO.Path.GetDirectoryName(st)
             ' The extension is dropped because FormValidate always appends ".csv".
             Field_Filename.Text = System.IO.Path.GetFileNameWithoutExtension(st)

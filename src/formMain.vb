@@ -578,7 +578,7 @@ Public Class formMain
 
             ' These header lines start with "//", the comment token used by cuSettingsLoad, so
             ' they are skipped on reload.
-            t.WriteLine("// " & My.Application.Info.Title & " v" & My.Application.Info.ProductName)
+            t.WriteLine("// " & My.Application.Info.Title & " v" & My.Application.Info.Version.ToString())
             t.WriteLine("// Settings File v1.0")
             t.WriteLine("")
             t.WriteLine(NAME_OPENLAST & ", " & state_settings.state_openlast)
@@ -672,7 +672,7 @@ Public Class formMain
                 Dim t As StreamWriter = New StreamWriter(state_datalogsettings.state_filepath, False)
 
                 t.WriteLine("Calibrator DataLog File")
-                t.WriteLine(My.Application.Info.Title & " v" & My.Application.Info.ProductName)
+                t.WriteLine(My.Application.Info.Title & " v" & My.Application.Info.Version.ToString())
                 t.WriteLine(My.Application.Info.Copyright)
                 t.WriteLine("")
 

@@ -45,8 +45,8 @@ Module moduleFileBox
 			folder = def
 			Call FileBoxFolderTest(folder, [create])
 		End If
-		' Trim removes every leading and trailing backslash, not just the final one.
-		If folder.EndsWith("\") Then folder = folder.Trim("\".ToCharArray)
+		' TrimEnd removes the trailing backslashes only, so a share's leading "\\" stays.
+		If folder.EndsWith("\") Then folder = folder.TrimEnd("\".ToCharArray)
 		Return folder
 	End Function
 
@@ -71,11 +71,10 @@ Module moduleFileBox
 	Public Function FileBoxBuildCompositeFolderDefault(ByVal folder As String, ByVal def As String, ByVal tokens As String(), ByVal replacements As String(), ByVal [create] As Boolean) As String
 
 		Dim s_folder As String = FileBoxBuildCompositeFolder(folder, tokens, replacements, [create])
-		' def gets the same token replacement. If it also fails, s_folder is Nothing and
-		' EndsWith raises a NullReferenceException.
+		' def gets the same token replacement. If it also fails, Nothing is returned.
 		If s_folder Is Nothing Then s_folder = FileBoxBuildCompositeFolder(def, tokens, replacements, [create])
-		If s_folder.EndsWith("\") Then
-			s_folder = s_folder.Trim("\".ToCharArray)
+		If s_folder IsNot Nothing AndAlso s_folder.EndsWith("\") Then
+			s_folder = s_folder.TrimEnd("\".ToCharArray)
 		End If
 		Return s_folder
 	End Function
@@ -160,6 +159,7 @@ Module moduleFileBox
 				' Start failures, such as a missing program, land in the catch and give False.
 				' The process is not waited on.
 				proc.Start()
+				proc.Dispose()
 				Return True
 			Catch ex As Exception
 
@@ -189,20 +189,21 @@ Module moduleFileBox
 	''' </summary>
 	Public Function FileBoxTryLoad(ByVal initialdirectory As String, ByVal defaultext As String, ByVal filter As String) As String
 
-		Dim OpenFileDialog As New OpenFileDialog()
-		OpenFileDialog.Title = "Open File..."
-		OpenFileDialog.Multiselect = False
-		OpenFileDialog.InitialDirectory = initialdirectory
-		OpenFileDialog.AddExtension = True
-		OpenFileDialog.DefaultExt = defaultext
-		OpenFileDialog.Filter = filter
-		OpenFileDialog.CheckPathExists = True
-		' The process's current directory is put back when the dialog closes, so relative
-		' paths used elsewhere are unaffected.
-		OpenFileDialog.RestoreDirectory = True
-		If OpenFileDialog.ShowDialog() = DialogResult.OK Then
-			Return OpenFileDialog.FileName
-		End If
+		Using OpenFileDialog As New OpenFileDialog()
+			OpenFileDialog.Title = "Open File..."
+			OpenFileDialog.Multiselect = False
+			OpenFileDialog.InitialDirectory = initialdirectory
+			OpenFileDialog.AddExtension = True
+			OpenFileDialog.DefaultExt = defaultext
+			OpenFileDialog.Filter = filter
+			OpenFileDialog.CheckPathExists = True
+			' The process's current directory is put back when the dialog closes, so relative
+			' paths used elsewhere are unaffected.
+			OpenFileDialog.RestoreDirectory = True
+			If OpenFileDialog.ShowDialog() = DialogResult.OK Then
+				Return OpenFileDialog.FileName
+			End If
+		End Using
 		Return Nothing
 
 	End Function

@@ -32,6 +32,7 @@ Module moduleGraphicBox
      ' draw the image
      g.DrawImage(the_image, New System.Drawing.Rectangle(0, 0, the_image.Width, the_image.Height), 0, 0, the_image.Width, the_image.Height, _
      System.Drawing.GraphicsUnit.Pixel, my_image_attributes)
+     my_image_attributes.Dispose()
 
   End Sub
 
@@ -46,9 +47,11 @@ Module moduleGraphicBox
 		g.TextRenderingHint = renderhint
 
 		' draw the string
-		g.DrawString(the_text, the_font, New System.Drawing.SolidBrush(the_color), sX, sY, format)
-		' dispose the string format
+		Dim brush As New System.Drawing.SolidBrush(the_color)
+		g.DrawString(the_text, the_font, brush, sX, sY, format)
+		' dispose the string format and the brush
 		format.Dispose()
+		brush.Dispose()
 
 	End Sub
 
@@ -56,15 +59,17 @@ Module moduleGraphicBox
 	Public Sub GraphicBoxPlotRectangle(ByRef g As System.Drawing.Graphics, ByVal s_x1 As Integer, ByVal s_dx As Integer, ByVal s_y1 As Integer, ByVal s_y2 As Integer, ByVal bk As System.Drawing.Color)
 
 		' The y values may come in either order; the fill spans the gap between them.
+		Dim brush As New System.Drawing.SolidBrush(bk)
 		If s_y1 < s_y2 Then
 
-           g.FillRectangle(New System.Drawing.SolidBrush(bk), s_x1, s_y1, s_dx, s_y2 - s_y1)
+           g.FillRectangle(brush, s_x1, s_y1, s_dx, s_y2 - s_y1)
 
         Else
 
-           g.FillRectangle(New System.Drawing.SolidBrush(bk), s_x1, s_y2, s_dx, s_y1 - s_y2)
+           g.FillRectangle(brush, s_x1, s_y2, s_dx, s_y1 - s_y2)
 
         End If
+		brush.Dispose()
 
      End Sub
 
@@ -91,20 +96,24 @@ Module moduleGraphicBox
 	Public Sub GraphicBoxClipCorner(ByRef g As System.Drawing.Graphics, ByVal r As Rectangle, ByVal dx As Integer, ByVal dy As Integer, ByVal bg As System.Drawing.Color)
 		' Row i is painted from Right - (dx - i) to Right, so the painted width shrinks by one
 		' pixel per row, giving a diagonal top-right corner.
+		Dim pen As New System.Drawing.Pen(bg)
 		For i As Integer = 0 To dy - 1
-			g.DrawLine(New System.Drawing.Pen(bg), r.Right - dx, r.Top + i, r.Right, r.Top + i)
+			g.DrawLine(pen, r.Right - dx, r.Top + i, r.Right, r.Top + i)
 			dx -= 1
 		Next
+		pen.Dispose()
 	End Sub
 
 	Public Sub GraphicBoxClipCorner2(ByRef g As System.Drawing.Graphics, ByVal r As Rectangle, ByVal bg As System.Drawing.Color)
 		' A 45-degree wedge as tall as r: the first row is r.Height wide and the last row is
 		' one pixel wide.
 		Dim dx As Integer = r.Height
+		Dim pen As New System.Drawing.Pen(bg)
 		For i As Integer = 0 To r.Height - 1
-			g.DrawLine(New System.Drawing.Pen(bg), r.Right - dx, r.Top + i, r.Right, r.Top + i)
+			g.DrawLine(pen, r.Right - dx, r.Top + i, r.Right, r.Top + i)
 			dx -= 1
 		Next
+		pen.Dispose()
 	End Sub
 
 End Module

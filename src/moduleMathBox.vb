@@ -37,7 +37,7 @@ Module moduleMathBox
 
 	' Purpose   : test bits in a mask and return true or false
 	Public Sub MathBoxIntMaskTest(ByVal flags As Integer, ByVal mask As Integer, ByRef result As Boolean)
-        If ((flags And mask) > 0) Then
+        If ((flags And mask) <> 0) Then
            result = True
         Else
            result = False

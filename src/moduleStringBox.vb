@@ -28,11 +28,11 @@ Module moduleStringBox
 					' ccc" with 2 gives "aaa " first.
 					If (i) < str.Length Then
 						' find the nearest space
-						Do While (i < str.Length - 1) And (str(i) <> " ")
+						Do While (i < str.Length) AndAlso (str(i) <> " ")
 							i += 1
 						Loop
 						' remove leading spaces
-						Do While (i < str.Length - 1) And (str(i) = " ")
+						Do While (i < str.Length) AndAlso (str(i) = " ")
 							i += 1
 						Loop
 						' extract the substring

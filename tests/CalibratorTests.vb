@@ -116,6 +116,7 @@ Public Class CalibratorTests
             d.ciUpdateActivity(123.456, "kBq", "Tc99m")
             Pump(300)
             Assert.Equal("123.46", d.ValueActivity)
+            Dim first As Bitmap = PrivateField(d, "state_bitmap")
             For Each style As controlCalibratorInterface.enumCalibratorInterfaceDisplayStyle In {controlCalibratorInterface.enumCalibratorInterfaceDisplayStyle.Squarish, controlCalibratorInterface.enumCalibratorInterfaceDisplayStyle.Longish}
                 d.DisplayStyle = style
                 Pump(300)
@@ -138,6 +139,8 @@ Public Class CalibratorTests
                 Next
                 Assert.InRange(right, activity.Right - activity.Width \ 8, activity.Right - 1)
             Next
+            ' each repaint releases the image it replaces
+            Assert.Throws(Of ArgumentException)(Function() first.Width)
         Finally
             host.Close()
         End Try
@@ -184,7 +187,7 @@ Public Class CalibratorTests
             f.miFileStop.PerformClick()
             Assert.Equal("Logging Stopped", f.fieldCalibratorInterface.ValueNotes)
             Dim lines As String() = IO.File.ReadAllLines(file)
-            Assert.Equal({"Calibrator DataLog File", "Calibrator Utility v3.0"}, lines.Take(2).ToArray())
+            Assert.Equal({"Calibrator DataLog File", "Calibrator Utility v3.0.0.0"}, lines.Take(2).ToArray())
             Assert.Equal("date,time,calibrator,port,nuclide,units,last,mean,min,max,count", lines(4))
             For Each row As String In lines.Skip(5)
                 Dim cells As String() = row.Split(","c)

@@ -70,6 +70,9 @@ Public Class MainTests
         Try
             Assert.True(WaitFor(Function() f.fieldCalibratorInterface.ValueConnection = "Unable To Open COM7"))
             Assert.Equal("", f.fieldCalibratorInterface.ValueActivity)
+            Dim crc15 As classCalibrator15Series = PrivateField(f, "state_crc15")
+            Assert.True(crc15.TryChangePort("COM8"))
+            Assert.False(crc15.TryChangePort("USB"))
         Finally
             f.Close()
         End Try

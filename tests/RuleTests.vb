@@ -121,6 +121,12 @@ Public Class RuleTests
             Assert.Empty(Shown(log))
             log.tsbToggleDetail.PerformClick()
             Assert.False(log.splitInspector.Panel2Collapsed)
+
+            ' an add that keeps failing is reported once, not again and again
+            log.MaxEvents = 0
+            log.eventsTSafeMessage("fifth")
+            Pump(200)
+            Assert.Empty(Shown(log))
         Finally
             host.Close()
         End Try
