@@ -27,7 +27,7 @@ Public MustInherit Class classCalibrator
 #Region "class functions - comms"
     Protected Sub debugMessageOutput(ByVal message As String)
         If (state_formmain Is Nothing) Then : Exit Sub : End If
-        Dim ds_extendedoff = state_formmain.state_settings.state_debug_extended
+        Dim ds_extended = state_formmain.state_settings.state_debug_extended
     End Sub
     Protected Sub debugMessageEvent(ByVal message As String)
         ' Event id 1000 is the default when the caller gives none.
@@ -39,8 +39,8 @@ Public MustInherit Class classCalibrator
     ''' </summary>
     Protected Sub debugMessageEvent(ByVal message As String, ByVal eid As Integer)
         If (state_formmain Is Nothing) Then : Exit Sub : End If
-        Dim ds_extendedoff = state_formmain.state_settings.state_debug_eventlog
-        If ds_extendedoff = False Then : Exit Sub : End If
+        Dim ds_eventlog = state_formmain.state_settings.state_debug_eventlog
+        If ds_eventlog = False Then : Exit Sub : End If
         If (state_eventlog Is Nothing) Then : Exit Sub : End If
         state_eventlog.eventsTSafeMessage(message, eid)
     End Sub
@@ -49,15 +49,15 @@ Public MustInherit Class classCalibrator
     End Sub
     Protected Sub debugMessageError(ByVal message As String, ByVal eid As Integer)
         If (state_formmain Is Nothing) Then : Exit Sub : End If
-        Dim ds_extendedoff = state_formmain.state_settings.state_debug_eventlog
-        If ds_extendedoff = False Then : Exit Sub : End If
+        Dim ds_eventlog = state_formmain.state_settings.state_debug_eventlog
+        If ds_eventlog = False Then : Exit Sub : End If
         If (state_eventlog Is Nothing) Then : Exit Sub : End If
         state_eventlog.eventsTSafeError(message, eid)
     End Sub
     Protected Sub debugMessageException(ByVal name As String, ByVal ex As Exception)
         If (state_formmain Is Nothing) Then : Exit Sub : End If
-        Dim ds_extendedoff = state_formmain.state_settings.state_debug_eventlog
-        If ds_extendedoff = False Then : Exit Sub : End If
+        Dim ds_eventlog = state_formmain.state_settings.state_debug_eventlog
+        If ds_eventlog = False Then : Exit Sub : End If
         If (state_eventlog Is Nothing) Then : Exit Sub : End If
         state_eventlog.eventsTSafeException(name, ex)
     End Sub
@@ -121,10 +121,7 @@ Public Structure structValueWithUnits
     Public Function strUnits() As String
         Select Case status
             Case enumValueStatus.OK
-                Dim unitpref = unitprefix_values.Substring(unitscale, 1).Trim()
-                Dim unitpost = unitpostfix
-                Dim str = unitpref & unitpost
-                Return str
+                Return unitprefix_values.Substring(unitscale, 1).Trim() & unitpostfix
         End Select
         Return ""
     End Function

@@ -99,30 +99,30 @@ Public Class classCalibrator15Series
         Return "Unknown"
     End Function
     Private Sub CommandIssueSynch()
-        Dim byteCounter As Integer = 0
+        Dim attemptCounter As Integer = 0
         Dim sentok As Boolean = False
         ' Runs at most ip_attempts times and stops after the first attempt that reads every
         ' expected byte. With zero attempts the result is Timeout.
-        While (byteCounter < Me.state_command.ip_attempts And sentok = False)
-            Dim _complete As Boolean
+        While (attemptCounter < Me.state_command.ip_attempts And sentok = False)
+            Dim complete As Boolean
             ' Clearing before each attempt discards bytes left by an earlier, partly answered
             ' attempt, so the reply lines up at index 0.
             Me.state_port.TryFIFOClear()
-            For Each _x0 As Char In Me.state_command.ip_command
-                Me.state_port.TryWrite(Me.state_command.ip_bytewritedelay, _x0)
+            For Each ch As Char In Me.state_command.ip_command
+                Me.state_port.TryWrite(Me.state_command.ip_bytewritedelay, ch)
             Next
-            Dim _test As Integer = 0
+            Dim byteIndex As Integer = 0
 
-            _complete = True
+            complete = True
             ' Stops at the first byte that times out. The next attempt rewrites the buffer from
             ' index 0.
-            While (_test < Me.state_command.ip_bytes_expected And _complete = True)
-                _complete = Me.state_port.TryReadByte(Me.state_command.ip_bytereadtimeout, Me.state_command.op_response(_test))
-                _test = _test + 1
+            While (byteIndex < Me.state_command.ip_bytes_expected And complete = True)
+                complete = Me.state_port.TryReadByte(Me.state_command.ip_bytereadtimeout, Me.state_command.op_response(byteIndex))
+                byteIndex = byteIndex + 1
             End While
 
-            sentok = _complete
-            byteCounter = byteCounter + 1
+            sentok = complete
+            attemptCounter = attemptCounter + 1
         End While
         If (sentok) Then
             Me.state_command.op_lastresult = enumCommandResult.Success
