@@ -284,7 +284,7 @@ Public Class classCalibrator25Series
         ' Purpose: Reads an Input report from the device using asynchronous access.
         ' ---
 
-        Dim inputReportBuffer As Byte()
+        Dim readBuffer As Byte()
         Dim dataString As String
         Dim hexNumber As String
         Dim i As Integer
@@ -292,30 +292,30 @@ Public Class classCalibrator25Series
         Dim Result As Boolean
 
         Try
-            inputReportBuffer = Nothing
+            readBuffer = Nothing
             readDelegate = DirectCast(ar.AsyncState, ReadInputReportDelegate)
             ' EndInvoke copies the read's ByRef outputs back into MyDeviceDetected,
-            ' inputReportBuffer and Result. AsyncState must be the delegate passed as the last
+            ' readBuffer and Result. AsyncState must be the delegate passed as the last
             ' BeginInvoke argument.
-            readDelegate.EndInvoke(MyDeviceDetected, inputReportBuffer, Result, ar)
+            readDelegate.EndInvoke(MyDeviceDetected, readBuffer, Result, ar)
 
             If (ar.IsCompleted And Result) Then
 
                 debugMessageOutput("An Input report has been read.")
-                debugMessageOutput(" Input Report ID: " & inputReportBuffer(0))
+                debugMessageOutput(" Input Report ID: " & readBuffer(0))
                 debugMessageOutput(" Input Report Data:")
 
                 dataString = ""
 
                 ' This starts at 1 because byte 0 is the report ID, which is logged separately.
-                For i = 1 To UBound(inputReportBuffer)
+                For i = 1 To UBound(readBuffer)
 
                     ' Hex drops leading zeros, so single digits are padded to keep two characters
                     ' per byte.
-                    If (Len(Hex(inputReportBuffer(i))) < 2) Then
-                        hexNumber = "0" & Hex(inputReportBuffer(i))
+                    If (Len(Hex(readBuffer(i))) < 2) Then
+                        hexNumber = "0" & Hex(readBuffer(i))
                     Else
-                        hexNumber = Hex(inputReportBuffer(i))
+                        hexNumber = Hex(readBuffer(i))
                     End If
 
                     dataString = dataString & hexNumber & " "
@@ -363,7 +363,7 @@ Public Class classCalibrator25Series
         Dim myGuidString As String
         Dim Result As Boolean
         Dim Security As FileIOApiDeclarations.SECURITY_ATTRIBUTES
-        Dim strNumberOfInputBuffers As String
+        Dim msg As String
         ReDim devicePathName(127)
 
         ' ---
@@ -432,7 +432,7 @@ Public Class classCalibrator25Series
                         debugMessageOutput("  Returned handle: " & Hex(HIDHandle) & "h")
 
                         ' -1 is the invalid-handle value CreateFile returns; that slot is skipped.
-                        If Not (HIDHandle = -1) Then
+                        If Not (HIDHandle = FileIOApiDeclarations.INVALID_HANDLE_VALUE) Then
 
 
                             ' ***
@@ -478,11 +478,11 @@ Public Class classCalibrator25Series
                                     HIDUsage = MyHID.GetHIDUsage(MyHID.Capabilities)
                                     MyHID.GetNumberOfInputBuffers(HIDHandle, NumberOfInputBuffers)
 
-                                    strNumberOfInputBuffers = "CRC25R found: "
-                                    strNumberOfInputBuffers += "VendorID=0x" & MyHID.DeviceAttributes.VendorID.ToString("X") & " "
-                                    strNumberOfInputBuffers += "ProductID=0x" & MyHID.DeviceAttributes.ProductID.ToString("X") & " "
-                                    strNumberOfInputBuffers += "InputBuffers=" & NumberOfInputBuffers.ToString() & " "
-                                    debugMessageEvent(strNumberOfInputBuffers)
+                                    msg = "CRC25R found: "
+                                    msg += "VendorID=0x" & MyHID.DeviceAttributes.VendorID.ToString("X") & " "
+                                    msg += "ProductID=0x" & MyHID.DeviceAttributes.ProductID.ToString("X") & " "
+                                    msg += "InputBuffers=" & NumberOfInputBuffers.ToString() & " "
+                                    debugMessageEvent(msg)
 
                                     MyDeviceDetected = True
 
@@ -527,14 +527,14 @@ Public Class classCalibrator25Series
                         debugMessageEvent("notification registration successful")
 
                         ' Get a handle for reading Input reports.
-                        ReadHandle = FileIOApiDeclarations.CreateFile(MyDevicePathName, FileIOApiDeclarations.GENERIC_READ, FileIOApiDeclarations.FILE_SHARE_READ Or FileIOApiDeclarations.FILE_SHARE_WRITE, Security, FileIOApiDeclarations.OPEN_EXISTING, &H40000000, 0)
+                        ReadHandle = FileIOApiDeclarations.CreateFile(MyDevicePathName, FileIOApiDeclarations.GENERIC_READ, FileIOApiDeclarations.FILE_SHARE_READ Or FileIOApiDeclarations.FILE_SHARE_WRITE, Security, FileIOApiDeclarations.OPEN_EXISTING, FileIOApiDeclarations.FILE_FLAG_OVERLAPPED, 0)
                         debugMessageOutput(MyDebugging.ResultOfAPICall("CreateFile, ReadHandle"))
                         debugMessageOutput("  Returned handle: " & Hex(ReadHandle) & "h")
 
                         ' When this fails the device still counts as detected but no write handle
                         ' is opened, and ExchangeInputAndOutputReports then skips every command
                         ' without starting a read.
-                        If (ReadHandle = -1) Then
+                        If (ReadHandle = FileIOApiDeclarations.INVALID_HANDLE_VALUE) Then
 
                             ' Can't get the exclusive access because the device is
                             ' already opened by another driver, or the device is a
@@ -542,16 +542,16 @@ Public Class classCalibrator25Series
 
                             ExclusiveAccess = True
 
-                            strNumberOfInputBuffers = "Device detected: "
-                            strNumberOfInputBuffers += "VendorID=0x" & MyHID.DeviceAttributes.VendorID.ToString("X") & " "
-                            strNumberOfInputBuffers += "ProductID=0x" & MyHID.DeviceAttributes.ProductID.ToString("X") & " "
-                            strNumberOfInputBuffers += "InputBuffers=" & NumberOfInputBuffers.ToString() & " "
-                            debugMessageEvent(strNumberOfInputBuffers)
+                            msg = "Device detected: "
+                            msg += "VendorID=0x" & MyHID.DeviceAttributes.VendorID.ToString("X") & " "
+                            msg += "ProductID=0x" & MyHID.DeviceAttributes.ProductID.ToString("X") & " "
+                            msg += "InputBuffers=" & NumberOfInputBuffers.ToString() & " "
+                            debugMessageEvent(msg)
 
-                            strNumberOfInputBuffers = "The device is a system " & HIDUsage & ". "
-                            strNumberOfInputBuffers += "Windows 2000 and Windows XP obtain exclusive access to Input and Output reports for this devices. "
-                            strNumberOfInputBuffers += "Applications can access Feature reports only. "
-                            debugMessageEvent(strNumberOfInputBuffers)
+                            msg = "The device is a system " & HIDUsage & ". "
+                            msg += "Windows 2000 and Windows XP obtain exclusive access to Input and Output reports for this devices. "
+                            msg += "Applications can access Feature reports only. "
+                            debugMessageEvent(msg)
 
                         Else
 
@@ -599,15 +599,14 @@ Public Class classCalibrator25Series
         Dim tempByte As Byte
         Dim tempChar As Char
         Dim tempIndex As Integer
-        Dim temp As IAsyncResult
         Dim theResult As Boolean
-        Dim Buffer2 As Hid.InputReport
+        Dim myInputReport As Hid.InputReport
 
         Try
 
             theResult = False
 
-            If (ReadHandle <> -1 And WriteHandle <> -1) Then
+            If (ReadHandle <> FileIOApiDeclarations.INVALID_HANDLE_VALUE And WriteHandle <> FileIOApiDeclarations.INVALID_HANDLE_VALUE) Then
 
                 If MyHID.Capabilities.OutputReportByteLength > 0 Then
 
@@ -692,12 +691,12 @@ Public Class classCalibrator25Series
                     ReDim InputReportBuffer(MyHID.Capabilities.InputReportByteLength - 1)
                     ' Read the Input report asynchronously.
 
-                    Buffer2 = New Hid.InputReport()
-                    readDelegate = New ReadInputReportDelegate(AddressOf Buffer2.Read)
+                    myInputReport = New Hid.InputReport()
+                    readDelegate = New ReadInputReportDelegate(AddressOf myInputReport.Read)
                     ' This returns at once, and the reply is handled in GetInputReportData.
                     ' readDelegate is passed as the state object so the callback can call
                     ' EndInvoke on it.
-                    temp = readDelegate.BeginInvoke(ReadHandle, HIDHandle, WriteHandle, MyDeviceDetected, InputReportBuffer, theResult, AddressOf GetInputReportData, readDelegate)
+                    readDelegate.BeginInvoke(ReadHandle, HIDHandle, WriteHandle, MyDeviceDetected, InputReportBuffer, theResult, AddressOf GetInputReportData, readDelegate)
 
 
                 Else
@@ -777,14 +776,14 @@ Public Class classCalibrator25Series
 
         Dim code As Byte
         Dim checksum As Integer
-        Dim checksumcomputed As Integer
+        Dim checksumrecv As Integer
         Dim count As Integer
         Dim datastring As String = ""
         Dim done As Boolean = False
         Dim i As Integer
 
         checksum = 0
-        checksumcomputed = 0
+        checksumrecv = 0
         count = 0
         ' This runs for every read, including the reply to "@", so state_lastpacket is cleared on
         ' every poll cycle and holds a reading only until the next read.
@@ -825,7 +824,7 @@ Public Class classCalibrator25Series
 
                         ' This is the checksum byte as sent in the packet, which the folded sum in
                         ' checksum must equal.
-                        checksumcomputed = InputReportBuffer(3 + count)
+                        checksumrecv = InputReportBuffer(3 + count)
                         done = True
 
                     End If
@@ -834,9 +833,9 @@ Public Class classCalibrator25Series
 
                         ' datastring must hold at least 18 characters; a shorter packet throws
                         ' here and is reported through the Catch as EID_BADPACKETEXCEPTION.
-                        ' Positions used: 2 calibrator, 3-10 isotope, 11-16 activity, 17 item
-                        ' count.
-                        Dim itemcount As Char = datastring.Substring(17, 1)
+                        ' Positions used: 2 calibrator, 3-10 isotope, 11-16 activity, 17 units
+                        ' code.
+                        Dim units As Char = datastring.Substring(17, 1)
 
                         ' The expected checksum is the length byte plus every data byte, folded
                         ' into 38..126: take mod 256, subtract 126 while above 126, then add 38
@@ -844,19 +843,19 @@ Public Class classCalibrator25Series
                         ' 218; 218 - 126 = 92, so the byte after the data must be 92. A sum of 10
                         ' becomes 48.
                         checksum = checksum Mod 256
-                        While (checksum > 126)
-                            checksum = checksum - (126)
+                        While (checksum > checksum_ceiling)
+                            checksum = checksum - checksum_ceiling
                         End While
-                        While (checksum < 38)
-                            checksum = checksum + (126 - 88)
+                        While (checksum < checksum_floor)
+                            checksum = checksum + checksum_floor
                         End While
 
-                        If (checksum = checksumcomputed) Then
+                        If (checksum = checksumrecv) Then
 
                             state_lastpacket.calibrator = datastring.Substring(2, 1)
                             state_lastpacket.isotope = datastring.Substring(3, 8)
                             state_lastpacket.isotope = state_lastpacket.isotope.Trim()
-                            state_lastpacket.TryParseActivityUnits(datastring.Substring(11, 6), itemcount)
+                            state_lastpacket.TryParseActivityUnits(datastring.Substring(11, 6), units)
                             ' This is the time of decoding on this PC, not a value taken from the
                             ' packet.
                             state_lastpacket.datestamp = Now()

@@ -222,7 +222,7 @@ Public Class classCalibrator55Series
 
                 'Device attachment.
 
-                Case &H8000 'DBT_DEVICEARRIVAL
+                Case DBT_DEVICEARRIVAL
 
                     debugMessageOutput("A device has been attached.")
 
@@ -238,7 +238,7 @@ Public Class classCalibrator55Series
 
                     'Device removal.
 
-                Case &H8004 'DBT_DEVICEREMOVECOMPLETE
+                Case DBT_DEVICEREMOVECOMPLETE
 
                     debugMessageOutput("A device has been removed.")
 
@@ -253,7 +253,7 @@ Public Class classCalibrator55Series
 
                     End If
 
-                Case 7 'DBT_DEVNODES_CHANGED
+                Case DBT_DEVNODES_CHANGED
 
                     debugMessageOutput("DEVNODES CHANGED!")
 
@@ -346,7 +346,7 @@ Public Class classCalibrator55Series
     ''' </summary>
     Public Function FindTheHid() As Boolean
 
-        Dim Attributes As FileIOApiDeclarations.SECURITY_ATTRIBUTES
+        Dim Security As FileIOApiDeclarations.SECURITY_ATTRIBUTES
 
         'Returns an array of device paths for devices with a specified GUID.
 
@@ -364,14 +364,13 @@ Public Class classCalibrator55Series
                 debugMessageEvent("looking for Gallavik USB device")
 
                 Dim classGuid As Guid = Guid.Empty
-                Dim deviceFound As Boolean = False
 
                 MyDeviceDetected = False
 
-                Attributes.lpSecurityDescriptor = 0
+                Security.lpSecurityDescriptor = 0
                 ' -1 is True here, so the handles created with these attributes can be inherited.
-                Attributes.bInheritHandle = -1
-                Attributes.nLength = Len(Attributes)
+                Security.bInheritHandle = -1
+                Security.nLength = Len(Security)
 
                 '  Get the device interface class GUID for HID class devices.
                 '  The routine stores the GUID in classGuid.
@@ -465,7 +464,7 @@ Public Class classCalibrator55Series
                         HIDHandle = FileIOApiDeclarations.CreateFile(DevicePathName(MemberIndex), _
                                                                     0, _
                                                                     FileIOApiDeclarations.FILE_SHARE_READ Or FileIOApiDeclarations.FILE_SHARE_WRITE, _
-                                                                    Attributes, _
+                                                                    Security, _
                                                                     FileIOApiDeclarations.OPEN_EXISTING, _
                                                                     0, _
                                                                     0)
@@ -601,7 +600,7 @@ Public Class classCalibrator55Series
                         ReadHandle = FileIOApiDeclarations.CreateFile(MyDevicePathName, _
                                                                       GENERIC_READ, _
                                                                       FileIOApiDeclarations.FILE_SHARE_READ Or FileIOApiDeclarations.FILE_SHARE_WRITE, _
-                                                                      Attributes, _
+                                                                      Security, _
                                                                       FileIOApiDeclarations.OPEN_EXISTING, _
                                                                       FileIOApiDeclarations.FILE_FLAG_OVERLAPPED, _
                                                                       0)
@@ -641,7 +640,7 @@ Public Class classCalibrator55Series
                             WriteHandle = FileIOApiDeclarations.CreateFile(MyDevicePathName, _
                                                                            GENERIC_WRITE, _
                                                                            FileIOApiDeclarations.FILE_SHARE_READ Or FileIOApiDeclarations.FILE_SHARE_WRITE, _
-                                                                           Attributes, _
+                                                                           Security, _
                                                                            FileIOApiDeclarations.OPEN_EXISTING, _
                                                                            0, _
                                                                            0)
@@ -696,7 +695,6 @@ Public Class classCalibrator55Series
         Dim x_commandbufferpointer As Int32
 
         Dim x_OutputReport As Hid.OutputReport
-        Dim x_ReadAsyncResult As System.IAsyncResult
         Dim x_InputReport As Hid.InputReport
         Dim x_ReadDelegate As ReadInputReportDelegate
 
@@ -799,7 +797,7 @@ Public Class classCalibrator55Series
                     x_ReadDelegate = AddressOf x_InputReport.Read
                     ' The delegate itself is passed as AsyncState so GetInputReportData can call
                     ' EndInvoke on it.
-                    x_ReadAsyncResult = x_ReadDelegate.BeginInvoke(ReadHandle, HIDHandle, WriteHandle, MyDeviceDetected, InputReportBuffer, x_success, AddressOf GetInputReportData, x_ReadDelegate)
+                    x_ReadDelegate.BeginInvoke(ReadHandle, HIDHandle, WriteHandle, MyDeviceDetected, InputReportBuffer, x_success, AddressOf GetInputReportData, x_ReadDelegate)
                 Else
 
                     x_errorString = "No attempt to read an Input report was made. "
@@ -877,14 +875,14 @@ Public Class classCalibrator55Series
         Dim char0 As Byte
         Dim i As Integer
         Dim charrecv As Byte
-        Dim checksumrecv As Byte
+        Dim count As Byte
         Dim checksumgen As Integer
         Dim databuff As String = ""
 
         Dim decodeok As Boolean = False
 
         checksumgen = 0
-        checksumrecv = 0
+        count = 0
 
         ' Cleared first so a failed decode never leaves an earlier reading in place.
         state_lastpacket.Reset()
@@ -905,23 +903,23 @@ Public Class classCalibrator55Series
             If command_decode = True Then 'wait for full packet
                 If Not InputReportBuffer Is Nothing Then
                     If InputReportBuffer(1) = AscW("$"c) Then
-                        checksumrecv = InputReportBuffer(2) - AscW("A"c)
+                        count = InputReportBuffer(2) - AscW("A"c)
                         checksumgen = InputReportBuffer(2)
-                        For i = 0 To (checksumrecv - 1)
+                        For i = 0 To (count - 1)
                             charrecv = InputReportBuffer(3 + i)
                             checksumgen += charrecv
                             databuff &= ChrW(charrecv)
                         Next
-                        char0 = InputReportBuffer(3 + checksumrecv)
+                        char0 = InputReportBuffer(3 + count)
                         decodeok = True
                     End If
                 End If
 
                 If (decodeok = True) Then
                     ' Data field positions: index 2 is the calibrator (1 char), 3..10 the isotope
-                    ' (8 chars, trimmed), 11..16 activity and units (6 chars), and 17 the
-                    ' stability indicator.
-                    Dim strStabilityIndicator As Char = databuff.Substring(17, 1)
+                    ' (8 chars, trimmed), 11..16 activity (6 chars), and 17 the
+                    ' units code.
+                    Dim units As Char = databuff.Substring(17, 1)
 
                     ' The checksum is the sum of the length byte and the data bytes, mod 256, then
                     ' folded: subtract 126 while above 126, add 38 while below 38. For example 200
@@ -938,7 +936,7 @@ Public Class classCalibrator55Series
                         state_lastpacket.calibrator = databuff.Substring(2, 1)
                         state_lastpacket.isotope = databuff.Substring(3, 8)
                         state_lastpacket.isotope = state_lastpacket.isotope.Trim
-                        state_lastpacket.TryParseActivityUnits(databuff.Substring(11, 6), strStabilityIndicator)
+                        state_lastpacket.TryParseActivityUnits(databuff.Substring(11, 6), units)
                         state_lastpacket.datestamp = Now
                         state_lastpacket.ok = True
                         RaiseEvent CRC55SeriesEvent(Me, New structGallavikEventArgs(state_lastpacket))
