@@ -183,8 +183,8 @@ Public Class controlEventLog
     ' Append an Event
     Private Sub lvAppendEvent(ByVal newevent As classEvent)
 
-        ' Skip Flag (Append Event)
-        Dim sf As Boolean
+        ' Show Flag (Append Event)
+        Dim showevent As Boolean
 
         ' Selection Stays on Top
         Dim selectontop As Boolean
@@ -198,7 +198,7 @@ Public Class controlEventLog
         selectontop = True
 
         ' *** CHECK FILTERS
-        sf = False
+        showevent = False
         ' If no filter is selected, tempitem is Nothing and the access throws, so the event is
         ' shown unfiltered.
         Try
@@ -208,15 +208,15 @@ Public Class controlEventLog
             ' *** FILTER: FILTER IS OFF
             If ((tempitem.state_id = FILTER_ALLITEMS) Or (tempitem.state_id = newevent.state_type)) Then
                 ' Condition: Show Event
-                sf = True
+                showevent = True
             End If
         Catch ex As Exception
             ' Default to no Filter
-            sf = True
+            showevent = True
         End Try
 
         ' *** SHOW EVENT
-        If (sf = True) Then
+        If (showevent = True) Then
 
             ' If selected Event needs to stay on Top
             If (fieldEventLog.SelectedItems.Count > 0) Then
@@ -421,15 +421,13 @@ Public Class controlEventLog
     Private Sub eventsProcessAction(ByVal action As enumEventLogAction, ByVal name As String, ByVal data As Object)
 
         Dim colour As structEventLogColour
-        Dim ex As Exception
 
         Try
             Select Case action
                 Case enumEventLogAction.AddEvent
                     eventsAddEvent(CType(data, structEventLogArgs))
                 Case enumEventLogAction.AddException
-                    ex = CType(data, System.Exception)
-                    eventsAddException(name, ex)
+                    eventsAddException(name, CType(data, System.Exception))
                 Case enumEventLogAction.ClearEvents
                     eventsClearAll()
                 Case enumEventLogAction.InspectorHighlight
@@ -438,9 +436,8 @@ Public Class controlEventLog
                 Case enumEventLogAction.InspectorNormal
                     inspectorNormal()
             End Select
-        Catch ex2 As Exception
-            ' Named ex2 because ex is already a local in this method.
-            eventsAddException("classEventLog", ex2)
+        Catch ex As Exception
+            eventsAddException("classEventLog", ex)
         End Try
 
     End Sub
@@ -479,9 +476,6 @@ Public Class controlEventLog
         ' Multi-Threading Variables
         Dim args() As Object
         Dim marshaldelegate As MarshalToForm
-        ' Used by the Catch clause below, which assigns to this existing variable rather than
-        ' declaring a new one.
-        Dim ex As Exception
 
         ' Set Arguments
         args = New Object() {action, name, data}
@@ -493,7 +487,7 @@ Public Class controlEventLog
             ' throws if the window handle does not exist yet or is gone, and the Catch drops that
             ' post without a trace.
             Me.BeginInvoke(marshaldelegate, args)
-        Catch ex
+        Catch ex As Exception
         End Try
 
     End Sub

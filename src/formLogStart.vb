@@ -25,7 +25,7 @@ Public Class formLogStart
     End Sub
 
 
-    Private Sub formEditorCalibrator_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub formLogStart_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         FormPopulate()
     End Sub
 
@@ -55,8 +55,8 @@ Public Class formLogStart
 
         'interval
         Field_Interval.Minimum = 1              'log rate is always at least 1 second
-        ' 60 * 60 = 3600 seconds, so the longest interval is one hour.
-        Field_Interval.Maximum = 60 * 60        'log rate is typically available during short-time not long-term data logging
+        ' SECS_HOUR is 3600 seconds, so the longest interval is one hour.
+        Field_Interval.Maximum = SECS_HOUR      'log rate is typically available during short-time not long-term data logging
         ' Value must be set after Minimum and Maximum. NumericUpDown throws if Value falls outside
         ' the current range, and the default Maximum of 100 would reject a stored interval such as
         ' 600.
@@ -135,17 +135,17 @@ Public Class formLogStart
 
     'browse for a sample log file and then get folder from that
     Private Sub Button_PickFilename_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_PickFilename.Click
-        Dim st As String = ""
-        If FileTryPick(st, state_settings_original.state_folder, "Data Log File (*.csv)|*.csv|All Files (*.*)|*.*") Then
-            Field_Folder.Text = System.IO.Path.GetDirectoryName(st)
+        Dim filepath As String = ""
+        If FileTryPick(filepath, state_settings_original.state_folder, "Data Log File (*.csv)|*.csv|All Files (*.*)|*.*") Then
+            Field_Folder.Text = System.IO.Path.GetDirectoryName(filepath)
             ' The extension is dropped because FormValidate always appends ".csv".
-            Field_Filename.Text = System.IO.Path.GetFileNameWithoutExtension(st)
+            Field_Filename.Text = System.IO.Path.GetFileNameWithoutExtension(filepath)
         End If
     End Sub
 
 
     'user editted the filename, double-check it's allowed
-    Private Sub Field_Filename_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Field_Filename.Leave
+    Private Sub Field_Filename_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Field_Filename.Leave
         ' This handles Leave, so stripping runs once focus moves rather than on every keystroke.
         Field_Filename.Text = FileBoxStripInvalidChars(Field_Filename.Text)
     End Sub

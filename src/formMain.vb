@@ -73,7 +73,7 @@ Public Class formMain
 
     Private Sub formLoad()
 
-        state_datalogger = New classDataLogger(1)
+        state_datalogger = New classDataLogger(DATALOGINDEX_COUNT)
         state_crc15 = New classCalibrator15Series(1, Me, fieldEventLog, fieldCalibratorInterface)
         state_crc25 = New classCalibrator25Series(Me, fieldEventLog, fieldCalibratorInterface)
         state_crc55 = New classCalibrator55Series(Me, fieldEventLog, fieldCalibratorInterface)
@@ -205,7 +205,7 @@ Public Class formMain
         End If
     End Sub
 
-    Private Sub TimerSplash_Tick_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimerSplash.Tick
+    Private Sub TimerSplash_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimerSplash.Tick
         TimerSplash.Stop()
         ' The splash window closes after one tick; the timer is stopped so it does not fire again.
         If splash_shown Then splash_window.Dispose()
@@ -651,9 +651,9 @@ Public Class formMain
                 logTrySaveData(packet, state_datalogger.tryGetValue(DATALOGINDEX_ACTIVITY))
 
                 'update the status information
-                Dim ds As String = state_log_counter & " record(s) saved  "
-                ds &= state_datalogger.tryGetStatus(DATALOGINDEX_ACTIVITY)
-                eventlogMessage(ds)
+                Dim status As String = state_log_counter & " record(s) saved  "
+                status &= state_datalogger.tryGetStatus(DATALOGINDEX_ACTIVITY)
+                eventlogMessage(status)
 
                 'reset and start measuring again
                 state_datalogger.tryReset(DATALOGINDEX_ACTIVITY)

@@ -106,7 +106,7 @@ Public Class formSettings
 
 
     ' form event
-    Private Sub fieldFilename_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles fieldFilename.Leave
+    Private Sub fieldFilename_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles fieldFilename.Leave
 
         ' update
         Me.fieldFilename.Text = moduleFileBox.FileBoxStripInvalidChars(Me.fieldFilename.Text)
