@@ -38,8 +38,7 @@ Public Class classColour
         ' Luma weights 0.3/0.59/0.11 sum to 1, so the result stays within 0..255. Pure red gives
         ' 76.5, which CInt rounds to 76. FromArgb with three values makes the colour opaque.
         Dim grayscale As Int32 = CInt((colorRGB.R * 0.3) + (colorRGB.G * 0.59) + (colorRGB.B * 0.11))
-        Dim grayColour As Color = Color.FromArgb(grayscale, grayscale, grayscale)
-        Return grayColour
+        Return Color.FromArgb(grayscale, grayscale, grayscale)
     End Function
 
     Public Sub makeGrayscale()

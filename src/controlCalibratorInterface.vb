@@ -1125,7 +1125,7 @@ Partial Public Class controlCalibratorInterface
             If tobj.state_color_BG <> Color.Transparent Then
                 ' The background is filled with its RGB but with state_color_BG_alpha as its
                 ' alpha, so the colour's own alpha is replaced.
-                Using bg As New SolidBrush(Drawing.Color.FromArgb(CInt(tobj.state_color_BG_alpha), CInt(tobj.state_color_BG.R), CInt(tobj.state_color_BG.G), CInt(tobj.state_color_BG.B)))
+                Using bg As New SolidBrush(Drawing.Color.FromArgb(tobj.state_color_BG_alpha, tobj.state_color_BG.R, tobj.state_color_BG.G, tobj.state_color_BG.B))
                     g.FillRectangle(bg, tobj.state_rect)
                 End Using
             End If

@@ -1234,7 +1234,7 @@ Public Class controlGraph
         For Each s As Double In New Double() {1, 2, 5, 10, 15, 30, 60, 120, 300, 600, 900, 1800, 3600, 7200, 10800, 21600, 43200}
             If s >= raw Then Return s
         Next
-        Return 86400 * Math.Ceiling(raw / 86400)
+        Return SECS_DAY * Math.Ceiling(raw / SECS_DAY)
 
     End Function
     ''' <summary>
@@ -1276,7 +1276,7 @@ Public Class controlGraph
             ' The Y axis shows the display prefix, held within its scale limits; values are
             ' rescaled to it from the base prefix they arrive in.
             Dim prefix As enumUnitPrefix = MathBoxIntSnap(CInt(state_yaxis.unit_prefix_display), CInt(state_yaxis.unit_scale_min), CInt(state_yaxis.unit_scale_max))
-            Dim scale As Double = 1000.0# ^ (CInt(state_yaxis.unit_prefix_base) - CInt(prefix))
+            Dim scale As Double = 1000.0# ^ (state_yaxis.unit_prefix_base - prefix)
 
             ' span of the plotted points: X in DateTime ticks, Y in display units
             Dim xmin As Double = Double.MaxValue

@@ -77,10 +77,10 @@ Module moduleGraphicBox
 
 		' Each adjustment is a fraction of the channel, e.g. R 200 with 0.2 gives 240, and
 		' -0.5 halves it.
-		Dim adjusted_a As Double = CDbl(original.A) * (1.0# + adjust_a)
-		Dim adjusted_r As Double = CDbl(original.R) * (1.0# + adjust_r)
-        Dim adjusted_g As Double = CDbl(original.G) * (1.0# + adjust_g)
-		Dim adjusted_b As Double = CDbl(original.B) * (1.0# + adjust_b)
+		Dim adjusted_a As Double = original.A * (1.0# + adjust_a)
+		Dim adjusted_r As Double = original.R * (1.0# + adjust_r)
+        Dim adjusted_g As Double = original.G * (1.0# + adjust_g)
+		Dim adjusted_b As Double = original.B * (1.0# + adjust_b)
 
 		' Only the top is clamped, so adjustments must be at least -1.0; FromArgb throws for a
 		' negative component.

@@ -99,8 +99,7 @@ Module moduleMathBox
 	' Purpose   : calculate percentage value
 	Public Function MathBoxIntPercentOf(ByVal value As Integer, ByVal pc As Double) As Integer
         ' CInt rounds halves to even: 50% of 5 is 2.5, which gives 2.
-        Dim this_value As Double = value * (pc / 100.0#)
-        Return CInt(this_value)
+        Return CInt(value * (pc / 100.0#))
 	End Function
 
 	' Purpose   : convert a value relative to a range to the value in a relative range
@@ -114,7 +113,7 @@ Module moduleMathBox
 		Dim oRange As Integer = oMax - oMin
 		Dim vRange As Integer = vMax - vMin
 		Dim vDelta As Integer = value - vMin
-		Dim vFactor As Double = CDbl(vDelta) / CDbl(vRange)
+		Dim vFactor As Double = vDelta / vRange
 
 		' A linear map, e.g. 25 in 0..100 onto 0..1000 gives 250. If oMax is below oMin, the
 		' mapping is inverted.
@@ -202,7 +201,7 @@ Module moduleMathBox
 		Dim oRange As Double = oMax - oMin
 		Dim vRange As Int64 = vMax - vMin
 		Dim vDelta As Int64 = value - vMin
-		Dim vFactor As Double = CDbl(vDelta) / CDbl(vRange)
+		Dim vFactor As Double = vDelta / vRange
 
 		Return (oRange * vFactor) + oMin
 
@@ -210,8 +209,7 @@ Module moduleMathBox
 
 	' Purpose   : calculate percentage value
 	Public Function MathBoxDoublePercentOf(ByVal value As Double, ByVal pc As Double) As Double
-		Dim this_value As Double = value * (pc / 100.0#)
-		Return this_value
+		Return value * (pc / 100.0#)
 	End Function
 
 #End Region
@@ -241,7 +239,7 @@ Module moduleMathBox
 	Public Function MathBoxCRC16Byte(ByVal crc16 As UInt16, ByVal b As Byte) As UInt16
         ' This must stay bit-for-bit identical to MathBoxCRC16Char so that both feed the same
         ' checksum.
-        Dim c As UInt16 = CUShort(b)
+        Dim c As UInt16 = b
         For i As Integer = 0 To 7
            If ((crc16 Xor c) And 1) > 0 Then
               crc16 = CUShort((crc16 >> 1) Xor &HA001)
@@ -309,17 +307,17 @@ Module moduleMathBox
 			bias = CSng(a1)
 			' A slope outside ±100 or a bias outside ±1,000,000 is rejected. Every failure
 			' sets isok False and leaves the identity 1x + 0.
-			If MathBoxSingleIsInRange(mult, CSng(-100), CSng(+100)) And MathBoxSingleIsInRange(bias, -1000000.0F, +1000000.0F) Then
+			If MathBoxSingleIsInRange(mult, -100.0F, +100.0F) And MathBoxSingleIsInRange(bias, -1000000.0F, +1000000.0F) Then
 				isok = True
 			Else
 				isok = False
-				mult = CSng(1.0)
-				bias = CSng(0.0)
+				mult = 1.0F
+				bias = 0.0F
 			End If
 		Else
 			isok = False
-			mult = CSng(1.0)
-			bias = CSng(0.0)
+			mult = 1.0F
+			bias = 0.0F
 		End If
 	End Sub
 
@@ -331,7 +329,7 @@ Module moduleMathBox
 			' and True. A buffer shorter than offset + 8 throws into the catch.
 			If buffer.Substring(offset, 8) = blanktest Then
 				' just return 0
-				resultvalue = CSng(0)
+				resultvalue = 0.0F
 				Return True
 			End If
 			' should be exactly 8 hex digits
@@ -346,7 +344,7 @@ Module moduleMathBox
 			Return True
 		Catch ex As Exception
 			' parse problem, return 0
-			resultvalue = CSng(0)
+			resultvalue = 0.0F
 			' A blank field and a failed parse both leave 0, so only the return value tells
 			' them apart.
 			Return False
@@ -358,7 +356,7 @@ Module moduleMathBox
 		Dim value As Double = 100.0#   ' if bounds are impossible return 100%
 		' The shortfall of value1 as a percentage of value2: 80 of 100 gives 20. A value2 of
 		' zero or below gives 100.
-		If value2 > 0 Then value = CDbl(value2 - value1) / CDbl(value2) * 100.0#
+		If value2 > 0 Then value = (value2 - value1) / value2 * 100.0#
 		Return value
 	End Function
 
@@ -369,22 +367,22 @@ Module moduleMathBox
 			agm_wf = Log10((agm_mean + 1) / 4444)
 			agm_wf /= newvalue
 			agm_wf /= agm_wf_old
-			If Double.IsNegativeInfinity(agm_wf) Then agm_wf = CDbl(0)
-			If Double.IsPositiveInfinity(agm_wf) Then agm_wf = CDbl(0)
-			If Double.IsInfinity(agm_wf) Then agm_wf = CDbl(0)
-			If Double.IsNaN(agm_wf) Then agm_wf = CDbl(0)
+			If Double.IsNegativeInfinity(agm_wf) Then agm_wf = 0.0#
+			If Double.IsPositiveInfinity(agm_wf) Then agm_wf = 0.0#
+			If Double.IsInfinity(agm_wf) Then agm_wf = 0.0#
+			If Double.IsNaN(agm_wf) Then agm_wf = 0.0#
 			agm_mean_old = agm_mean
 			agm_mean = newvalue + (agm_mean_old * agm_wf)
 			agm_mean /= (agm_wf + 1)
 		Catch ex As Exception
-			agm_mean = CDbl(0)
+			agm_mean = 0.0#
 		End Try
 	End Sub
 
-	Private agm_mean As Double = CDbl(0)
-	Private agm_mean_old As Double = CDbl(0)
-	Private agm_wf As Double = CDbl(1)
-	Private agm_wf_old As Double = CDbl(1)
+	Private agm_mean As Double = 0.0#
+	Private agm_mean_old As Double = 0.0#
+	Private agm_wf As Double = 1.0#
+	Private agm_wf_old As Double = 1.0#
 
 #End Region
 
