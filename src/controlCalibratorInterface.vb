@@ -695,7 +695,7 @@ Partial Public Class controlCalibratorInterface
     End Sub
 
     ' events -------------------------------------------------------------------
-    Private Sub Field_MainPanelDB_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles fieldPanelDB.Paint
+    Private Sub fieldPanelDB_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles fieldPanelDB.Paint
 
         ' The whole image is rebuilt from the current state on every paint, at the panel's current
         ' size. It is then drawn unscaled at (0,0), so the bitmap and the panel must be the same
@@ -710,7 +710,7 @@ Partial Public Class controlCalibratorInterface
         End If
 
     End Sub
-    Private Sub Field_MainPanelDB_ReSize(ByVal sender As Object, ByVal e As System.EventArgs) Handles fieldPanelDB.Resize
+    Private Sub fieldPanelDB_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles fieldPanelDB.Resize
 
         Call ciRedraw()
 

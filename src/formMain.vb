@@ -305,7 +305,7 @@ Public Class formMain
 
 #Region "calibrator state objects"
 
-    Private Sub state_crc15_CRC15REvent(ByVal sender As Object, ByVal CRC15REventArgs As structGallavikEventArgs) Handles state_crc15.CRC15SeriesEvent
+    Private Sub state_crc15_CRC15SeriesEvent(ByVal sender As Object, ByVal CRC15REventArgs As structGallavikEventArgs) Handles state_crc15.CRC15SeriesEvent
         ' Events from a device object that is not the selected type, or that arrive while
         ' disconnected, are ignored. This lets all three objects stay alive at once.
         If state_connected And state_type = enumCalibratorType.Gallavik_CRC15_Series Then
@@ -333,7 +333,7 @@ Public Class formMain
         End If
     End Sub
 
-    Private Sub state_crc25_CRC25REvent(ByVal sender As Object, ByVal CRC25REventArgs As structGallavikEventArgs) Handles state_crc25.CRC25SeriesEvent
+    Private Sub state_crc25_CRC25SeriesEvent(ByVal sender As Object, ByVal CRC25REventArgs As structGallavikEventArgs) Handles state_crc25.CRC25SeriesEvent
         If state_connected And state_type = enumCalibratorType.Gallavik_CRC25_Series Then
             Select Case CRC25REventArgs.event_code
                 Case enumGallavikEventCode.ThreadComplete
@@ -357,7 +357,7 @@ Public Class formMain
         End If
     End Sub
 
-    Private Sub state_crc55_CRC55REvent(ByVal sender As Object, ByVal CRC55REventArgs As structGallavikEventArgs) Handles state_crc55.CRC55SeriesEvent
+    Private Sub state_crc55_CRC55SeriesEvent(ByVal sender As Object, ByVal CRC55REventArgs As structGallavikEventArgs) Handles state_crc55.CRC55SeriesEvent
         If state_connected And state_type = enumCalibratorType.Gallavik_CRC55_Series Then
             Select Case CRC55REventArgs.event_code
                 Case enumGallavikEventCode.ThreadComplete
